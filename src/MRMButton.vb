@@ -119,7 +119,7 @@ Public Class MRMButton
                 ' size and never enlarged. Example: a 400x200 image in a 100x100 control gives
                 ' Ratio 4 and a 100x50 drawing.
                 If Me.Image.Width > Me.Width AndAlso Me.Image.Height > Me.Height Then
-                    If Me.Image.Width > Me.Image.Height Then
+                    If Me.Image.Width / Me.Width > Me.Image.Height / Me.Height Then
                         Ratio = CDbl(Me.Image.Width / Me.Width)
                     Else
                         Ratio = CDbl(Me.Image.Height / Me.Height)
