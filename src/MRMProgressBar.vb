@@ -6,8 +6,8 @@ Public Class MRMProgressBar
     Inherits System.Windows.Forms.PictureBox
 
     ''' <summary>
-    ''' Member order fixes the numeric values, and Draw also passes that value as the gradient angle
-    ''' in degrees.
+    ''' Member order fixes the numeric values, which match LinearGradientMode's Horizontal and
+    ''' Vertical, so Draw also passes that value as the gradient mode.
     ''' </summary>
     Enum ProgressBarDirection
         DIRECTION_HORIZONTAL
@@ -17,8 +17,8 @@ Public Class MRMProgressBar
 #Region "Variables"
 
     ''' <summary>
-    ''' Cached between paints. Any change to size or fill colors disposes it so that Draw rebuilds
-    ''' it.
+    ''' Cached between paints. Any change to size, fill colors or direction disposes it so that Draw
+    ''' rebuilds it.
     ''' </summary>
     Private mainBrush As Brush
 
@@ -132,6 +132,10 @@ Public Class MRMProgressBar
             If Value <> Me._Direction Then
                 Me._Direction = Value
                 ' Suirdraw
+                If mainBrush IsNot Nothing Then
+                    mainBrush.Dispose()
+                    mainBrush = Nothing
+                End If
                 Me.Refresh()
             End If
         End Set
@@ -180,7 +184,7 @@ Public Class MRMProgressBar
                 rectBrush = New RectangleF(0, 0, CSng(Me.Width), CSng(Me.Height))
                 mainBrush = New System.Drawing.Drawing2D.LinearGradientBrush(rectBrush, _
                                                                              Me.FillColor, Me.FillEndColor, _
-                                                                             CSng(Me.Direction))
+                                                                             CType(Me.Direction, System.Drawing.Drawing2D.LinearGradientMode))
             Else
                 mainBrush = New SolidBrush(Me.FillColor)
             End If
