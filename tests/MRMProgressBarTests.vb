@@ -33,13 +33,13 @@ Public Class MRMProgressBarTests
         Dim Bar As MRMProgressBar = Gauge(100, 100)
         Bar.FillEndColor = Color.Lime
         Shot(Bar)
-        Bar.FillColor = Color.Blue
-        AssertColor(Color.Blue, Shot(Bar).GetPixel(0, 50), 4)
+        Bar.FillColor = Color.Yellow
+        AssertColor(Color.Yellow, Shot(Bar).GetPixel(0, 50), 4)
         Bar.Width = 100
         AssertColor(Color.Lime, Shot(Bar).GetPixel(99, 50), 4)
         Bar.Direction = MRMProgressBar.ProgressBarDirection.DIRECTION_VERTICAL
         Dim Upright As Bitmap = Shot(Bar)
-        AssertColor(Color.Blue, Upright.GetPixel(99, 0), 4)
+        AssertColor(Color.Yellow, Upright.GetPixel(99, 0), 4)
         AssertColor(Color.Lime, Upright.GetPixel(0, 99), 4)
     End Sub
 
