@@ -9,6 +9,9 @@ Partial Class MRMProgressBar
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing AndAlso mainBrush IsNot Nothing Then
+                mainBrush.Dispose()
+            End If
         Finally
             MyBase.Dispose(disposing)
         End Try
