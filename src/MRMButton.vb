@@ -98,8 +98,6 @@ Public Class MRMButton
 
     Public Sub ImageButton_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
-        Dim H As Integer
-        Dim L As Integer
         Dim Bh As SolidBrush
 
         Dim Ratio As Double
