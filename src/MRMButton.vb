@@ -118,22 +118,22 @@ Public Class MRMButton
                 ' Ratio 4 and a 100x50 drawing.
                 If Me.Image.Width > Me.Width AndAlso Me.Image.Height > Me.Height Then
                     If Me.Image.Width / Me.Width > Me.Image.Height / Me.Height Then
-                        Ratio = CDbl(Me.Image.Width / Me.Width)
+                        Ratio = Me.Image.Width / Me.Width
                     Else
-                        Ratio = CDbl(Me.Image.Height / Me.Height)
+                        Ratio = Me.Image.Height / Me.Height
                     End If
                 ElseIf Me.Image.Width > Me.Width Then
-                    Ratio = CDbl(Me.Image.Width / Me.Width)
+                    Ratio = Me.Image.Width / Me.Width
                 Else
                     If Me.Image.Height > Me.Height Then
-                        Ratio = CDbl(Me.Image.Height / Me.Height)
+                        Ratio = Me.Image.Height / Me.Height
 
                     End If
                 End If
 
                 ' Sizes are rounded up, e.g. 250 / 3 = 83.33 is drawn as 84 pixels.
-                NewL = Integer.Parse(Math.Ceiling(CDbl(Me.Image.Width / Ratio)).ToString)
-                NewH = Integer.Parse(Math.Ceiling(CDbl(Me.Image.Height / Ratio)).ToString)
+                NewL = CInt(Math.Ceiling(Me.Image.Width / Ratio))
+                NewH = CInt(Math.Ceiling(Me.Image.Height / Ratio))
 
                 '-------------------------- Dessin de l'image -----------------------------------------
                 e.Graphics.DrawImage(Me.Image, 0, 0, NewL, NewH)
