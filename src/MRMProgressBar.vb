@@ -181,7 +181,7 @@ Public Class MRMProgressBar
             If Me.FillEndColor <> Color.Transparent Then
                 ' The gradient spans the whole control, not just the filled part, so the color at
                 ' the fill's edge shifts as Value grows.
-                rectBrush = New RectangleF(0, 0, CSng(Me.Width), CSng(Me.Height))
+                rectBrush = New RectangleF(0, 0, Me.Width, Me.Height)
                 mainBrush = New System.Drawing.Drawing2D.LinearGradientBrush(rectBrush, _
                                                                              Me.FillColor, Me.FillEndColor, _
                                                                              CType(Me.Direction, System.Drawing.Drawing2D.LinearGradientMode))
@@ -191,12 +191,12 @@ Public Class MRMProgressBar
         End If
 
         If (Me.Direction = ProgressBarDirection.DIRECTION_HORIZONTAL) Then
-            rectFul = New RectangleF(0, 0, CSng(PourMax(Me.Value, Me.Maximum, Me.Width)), CSng(Me.Height))
+            rectFul = New RectangleF(0, 0, PourMax(Me.Value, Me.Maximum, Me.Width), Me.Height)
         Else
             ' Vertical fill grows upward from the bottom edge. Example: Height 100 at 25 percent
             ' gives a rectangle at y 75 that is 25 high.
-            rectFul = New RectangleF(0, Me.Height - CSng(PourMax(Me.Value, Me.Maximum, Me.Height)), _
-                                     CSng(Me.Width), CSng(PourMax(Me.Value, Me.Maximum, Me.Height)))
+            rectFul = New RectangleF(0, Me.Height - PourMax(Me.Value, Me.Maximum, Me.Height), _
+                                     Me.Width, PourMax(Me.Value, Me.Maximum, Me.Height))
         End If
 
         e.Graphics.FillRectangle(mainBrush, rectFul)
@@ -224,7 +224,7 @@ Public Class MRMProgressBar
         Else
             ' The / operator divides as Double. Example: Value 30, Maximum 100 and Max 200 give
             ' 60. A Value above Maximum yields more than Max.
-            Return Single.Parse(CStr(Pos / Tot * Max))
+            Return CSng(Pos / Tot * Max)
         End If
     End Function
 
